@@ -170,7 +170,7 @@ Namespace AddinExpress.MSO
     End Class
 
     ''' <summary>
-    ''' The ribbons a control shows on; the designer names Excel's workbook ribbon by its value.
+    ''' The ribbons a control shows on; the designer gives every control the value 524288.
     ''' </summary>
     <Flags()> _
     Public Enum ADXRibbons
