@@ -189,9 +189,11 @@ Namespace Microsoft.Office.Interop.Excel
         ''' </summary>
         Public Overrides Function ToString() As String
             Dim Filled = Store.Where(Function(Pair) Pair.Value.Value IsNot Nothing).Select(Function(Pair) Pair.Key).ToList()
+            Dim LastRow As Integer = Filled.Select(Function(Key) Key.Item1).DefaultIfEmpty().Max()
+            Dim LastColumn As Integer = Filled.Select(Function(Key) Key.Item2).DefaultIfEmpty().Max()
             Dim Text As New StringBuilder
-            For Row As Integer = 1 To If(Filled.Count = 0, 0, Filled.Max(Function(Key) Key.Item1))
-                For Column As Integer = 1 To Filled.Max(Function(Key) Key.Item2)
+            For Row As Integer = 1 To LastRow
+                For Column As Integer = 1 To LastColumn
                     If Column > 1 Then Text.Append(vbTab)
                     Text.Append(Convert.ToString(CellAt(Row, Column).Value, CultureInfo.InvariantCulture))
                 Next
@@ -225,7 +227,7 @@ Namespace Microsoft.Office.Interop.Excel
                 Return New Range(Sheet, CellRow, CellColumn, CellRow, CellColumn)
             End Get
             Set(ByVal value As Object)
-                Sheet.CellAt(Row + RowIndex - 1, Column + ColumnIndex - 1).Value = value
+                DirectCast(Item(RowIndex, ColumnIndex), Range).Value = value
             End Set
         End Property
 
