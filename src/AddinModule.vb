@@ -70,6 +70,8 @@ Public Class AddinModule
         Me.ExcelApp.DisplayAlerts = False
         Me.ExcelApp.StatusBar = "Por favor, aguarde..."
         Me.ExcelApp.ScreenUpdating = False
+        ' The Finally below hands alerts, status bar and screen back to Excel on any exit.
+        Try
 
         ' Excluir a planilha "Matriz e vetores" se já existir
         Dim xlSheets As Excel.Sheets
@@ -140,11 +142,13 @@ Public Class AddinModule
         ' Selecionando a planilha
         Me.ExcelApp.ActiveWorkbook.Worksheets("Matriz e vetores").Select()
 
-        ' Pronto para trabalhar
-        Me.ExcelApp.DisplayAlerts = True
-        ' False hands the status bar back to Excel.
-        Me.ExcelApp.StatusBar = False
-        Me.ExcelApp.ScreenUpdating = True
+        Finally
+            ' Pronto para trabalhar
+            Me.ExcelApp.DisplayAlerts = True
+            ' False hands the status bar back to Excel.
+            Me.ExcelApp.StatusBar = False
+            Me.ExcelApp.ScreenUpdating = True
+        End Try
     End Sub
 
     ''' <summary>
@@ -160,6 +164,8 @@ Public Class AddinModule
         Me.ExcelApp.DisplayAlerts = False
         Me.ExcelApp.StatusBar = "Por favor, aguarde..."
         Me.ExcelApp.ScreenUpdating = False
+        ' The Finally below hands alerts, status bar and screen back to Excel on any exit.
+        Try
 
         ' Decidir método de resolução
         Dim PHINumero, PHITodim, VetX, VetY, VetT, Iter As Integer
@@ -520,7 +526,8 @@ Public Class AddinModule
             ' about 9.1e17, overflows Integer but fits in Long. For example, 10 alternatives and 6
             ' players give 1,000,000 rows and stay unrestricted, while a seventh player gives
             ' 10,000,000 rows and switches to consensus.
-            If JogadasViaveis > 1048576 Then
+            ' Combinations start at row 5, so at most 1048576 - 4 of them fit.
+            If JogadasViaveis > 1048576 - 4 Then
                 JogadasViaveis = Alternativas
                 ' The ribbon box stays ticked, so later runs remain restricted until the user
                 ' clears it.
@@ -1029,11 +1036,11 @@ Public Class AddinModule
         End Select
 
         If EQCount > 0 Then
-            ' DateDiff with "n" gives the minutes, and the seconds are taken modulo 60, so 125
+            ' The elapsed seconds give the whole minutes and, modulo 60, the seconds left, so 125
             ' seconds read as 2 minutes and 5 seconds.
-            xlPlanilha2.Cells(2, 2).Value = "UFManager, versão acadêmica " & Versao & " (calculado em " & Now & " com tempo de execução de " & DateDiff("n", tm, Now) & " minutos e " & (DateDiff("s", tm, Now) Mod 60) & " segundos)"
+            xlPlanilha2.Cells(2, 2).Value = "UFManager, versão acadêmica " & Versao & " (calculado em " & Now & " com tempo de execução de " & (DateDiff("s", tm, Now) \ 60) & " minutos e " & (DateDiff("s", tm, Now) Mod 60) & " segundos)"
         Else
-            xlPlanilha2.Cells(2, 2).Value = "UFManager, versão acadêmica " & Versao & " (calculado em " & Now & " com tempo de execução de " & DateDiff("n", tm, Now) & " minutos e " & (DateDiff("s", tm, Now) Mod 60) & " segundos)"
+            xlPlanilha2.Cells(2, 2).Value = "UFManager, versão acadêmica " & Versao & " (calculado em " & Now & " com tempo de execução de " & (DateDiff("s", tm, Now) \ 60) & " minutos e " & (DateDiff("s", tm, Now) Mod 60) & " segundos)"
             ' The message goes in row 4, just left of the solution columns.
             xlPlanilha2.Cells(4, (Jogadores * 2) + 2).Value = "Não foram encontrados equilíbrios/soluções."
         End If
@@ -1046,10 +1053,12 @@ Public Class AddinModule
 
         Me.ExcelApp.ActiveWorkbook.Worksheets("Jogo").Select()
 
-        ' Pronto para trabalhar
-        Me.ExcelApp.DisplayAlerts = True
-        Me.ExcelApp.StatusBar = False
-        Me.ExcelApp.ScreenUpdating = True
+        Finally
+            ' Pronto para trabalhar
+            Me.ExcelApp.DisplayAlerts = True
+            Me.ExcelApp.StatusBar = False
+            Me.ExcelApp.ScreenUpdating = True
+        End Try
     End Sub
 
     Private Sub SobreUFManager_OnClick(ByVal sender As System.Object, ByVal control As AddinExpress.MSO.IRibbonControl, ByVal pressed As Boolean) Handles SobreUFManager.OnClick

@@ -168,6 +168,17 @@ Public Class AddinModuleTests
     End Sub
 
     <Fact()>
+    Public Sub FailedClickHandsAlertsStatusBarAndScreenBackToExcel()
+        Start(2, 3, 2)
+        ' A blank box fails after the old input sheet is gone; solving then finds no input sheet.
+        Controls.OfType(Of ADXRibbonEditBox)().First().Text = ""
+        Assert.Throws(Of InvalidCastException)(Sub() Click("Criar matriz e vetores"))
+        Assert.Equal(New Object() {True, False, True}, {App.DisplayAlerts, App.StatusBar, App.ScreenUpdating})
+        Assert.ThrowsAny(Of Exception)(Sub() Solve("Phi UTODIM"))
+        Assert.Equal(New Object() {True, False, True}, {App.DisplayAlerts, App.StatusBar, App.ScreenUpdating})
+    End Sub
+
+    <Fact()>
     Public Sub SobreFollowsTheAboutLinkInNewWindow()
         Start(2, 2, 1)
         Dim Output As New StringWriter, Before As TextWriter = Console.Out
