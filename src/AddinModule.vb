@@ -191,8 +191,8 @@ Public Class AddinModule
         End Select
 
         ' Contadores
-        Dim TodimK, TodimL, TodimL2, ContCriterios, ContCriterios2, ContPasso, ContColuna, EO, Turno As Integer
-        Dim WhaleyC, WhaleyT, LayDownC, Aw, Counter, EQCount, JogadoresIguais, Grid As Integer
+        Dim TodimK, TodimL, TodimL2, ContCriterios, ContCriterios2, ContPasso, ContColuna, ContJogador, Turno As Integer
+        Dim ContJogador2, AjusteColuna, JogadoresDeAcordo, Counter, EQCount, JogadoresIguais, Grid As Integer
         Dim Flag As Boolean
         ' Long because A^J is computed before it is capped.
         Dim JogadasViaveis, PosicaoRepeticao As Long
@@ -737,8 +737,8 @@ Public Class AddinModule
                 Dim VetorV(0 To Jogadores - 1) As Object
 
                 ' Variáveis de controle
-                Aw = 0
-                LayDownC = -1
+                JogadoresDeAcordo = 0
+                AjusteColuna = -1
                 Counter = 0
                 Flag = True
 
@@ -748,7 +748,7 @@ Public Class AddinModule
 
                 For ContCriterios = 0 To Jogadores - 2
                     For ContPasso = 1 To Alternativas
-                        LayDownC = -1
+                        AjusteColuna = -1
                         For ContCriterios2 = 1 To Jogadores
                             TodimL = Jogadores - ContCriterios2
                             If (TodimL = Jogadores - 1) And PhiGrauJogadorJogo(Counter) <> "" Then
@@ -762,32 +762,32 @@ Public Class AddinModule
                                 If MatrizGrau(TodimK, TodimL) = VetorV(TodimL) Then
                                     If TodimL <> Jogadores - 1 Then
                                         ' Último equilíbrio de j
-                                        For WhaleyT = 1 To Jogadores - 1
-                                            If (MatrizJogadas(TodimK, Jogadores - WhaleyT - 1) = EquilibrioReferendum(Jogadores - WhaleyT - 1)) And (MatrizGrau(TodimK, WhaleyT) >= VetorV(WhaleyT)) Then
-                                                Aw = Aw + 1
+                                        For ContJogador2 = 1 To Jogadores - 1
+                                            If (MatrizJogadas(TodimK, Jogadores - ContJogador2 - 1) = EquilibrioReferendum(Jogadores - ContJogador2 - 1)) And (MatrizGrau(TodimK, ContJogador2) >= VetorV(ContJogador2)) Then
+                                                JogadoresDeAcordo = JogadoresDeAcordo + 1
                                             End If
                                         Next
-                                        If Aw = Jogadores - 1 Then
+                                        If JogadoresDeAcordo = Jogadores - 1 Then
                                             VetorV(TodimL) = MatrizGrau(TodimK, TodimL)
                                             EquilibriosJogo(TodimL) = MatrizJogadas(TodimK, TodimL)
                                         End If
-                                        Aw = 0
+                                        JogadoresDeAcordo = 0
                                     Else
                                         If Flag = True Then
                                             ' Pega qualquer solução
-                                            For WhaleyT = 1 To Jogadores - 1
-                                                If (MatrizJogadas(TodimK, Jogadores - WhaleyT - 1) = EquilibrioReferendum(Jogadores - WhaleyT - 1)) And (MatrizGrau(TodimK, WhaleyT) >= VetorV(WhaleyT)) Then
-                                                    Aw = Aw + 1
+                                            For ContJogador2 = 1 To Jogadores - 1
+                                                If (MatrizJogadas(TodimK, Jogadores - ContJogador2 - 1) = EquilibrioReferendum(Jogadores - ContJogador2 - 1)) And (MatrizGrau(TodimK, ContJogador2) >= VetorV(ContJogador2)) Then
+                                                    JogadoresDeAcordo = JogadoresDeAcordo + 1
                                                 End If
                                             Next
-                                            If Aw = Jogadores - 1 Then
+                                            If JogadoresDeAcordo = Jogadores - 1 Then
                                                 If Flag = True Then
                                                     PhiGrauJogadorJogo(Grid) = MatrizJogadas(TodimK, Jogadores - 1)
                                                     PhiGrauJogador(Grid) = MatrizGrau(TodimK, TodimL)
                                                     Grid = Grid + 1
                                                 End If
                                             End If
-                                            Aw = 0
+                                            JogadoresDeAcordo = 0
                                         End If
                                     End If
                                 End If
@@ -795,7 +795,7 @@ Public Class AddinModule
                                 ' Encontra grau maior
                                 If MatrizGrau(TodimK, TodimL) > VetorV(TodimL) Then
 
-                                    For ContColuna = 2 + LayDownC To Jogadores
+                                    For ContColuna = 2 + AjusteColuna To Jogadores
                                         If ContColuna <= Jogadores Then
                                             If Jogadores - ContColuna <> TodimL Then
                                                 If MatrizJogadas(TodimK, Jogadores - ContColuna) = EquilibrioReferendum(Jogadores - ContColuna) Then
@@ -811,7 +811,7 @@ Public Class AddinModule
                                         End If
                                     Next
 
-                                    If LayDownC = 0 Then
+                                    If AjusteColuna = 0 Then
                                         If MatrizJogadas(TodimK, Jogadores - 1) = EquilibriosJogo(Jogadores - 1) Then
                                             TodimL2 = TodimL2 + 1
                                         End If
@@ -825,26 +825,26 @@ Public Class AddinModule
                                     ' Impede sobreposição de soluções de jogadores de grau 1
                                     If TodimL = Jogadores - 1 Then
                                         If PhiGrauJogadorJogo(0) <> "" Then
-                                            For WhaleyT = 1 To Jogadores - 1
-                                                If (MatrizJogadas(TodimK, Jogadores - WhaleyT - 1) = EquilibrioReferendum(Jogadores - WhaleyT - 1)) And (MatrizGrau(TodimK, WhaleyT) >= VetorV(WhaleyT)) Then
-                                                    Aw = Aw + 1
+                                            For ContJogador2 = 1 To Jogadores - 1
+                                                If (MatrizJogadas(TodimK, Jogadores - ContJogador2 - 1) = EquilibrioReferendum(Jogadores - ContJogador2 - 1)) And (MatrizGrau(TodimK, ContJogador2) >= VetorV(ContJogador2)) Then
+                                                    JogadoresDeAcordo = JogadoresDeAcordo + 1
                                                 End If
                                             Next
-                                            If Aw = Jogadores - 1 Then
+                                            If JogadoresDeAcordo = Jogadores - 1 Then
                                                 Counter = 0
-                                                For EO = 0 To Jogadores - 1
-                                                    PhiGrauJogadorJogo(EO) = ""
-                                                    PhiGrauJogador(EO) = ""
+                                                For ContJogador = 0 To Jogadores - 1
+                                                    PhiGrauJogadorJogo(ContJogador) = ""
+                                                    PhiGrauJogador(ContJogador) = ""
                                                 Next
                                             End If
-                                            Aw = 0
+                                            JogadoresDeAcordo = 0
                                         End If
                                     End If
                                 End If
                                 TodimL2 = 0
                             Next
 
-                            LayDownC = 0
+                            AjusteColuna = 0
                             TodimL2 = 0
                             Turno = Turno + 1
 
@@ -858,8 +858,6 @@ Public Class AddinModule
                                     End If
                                 End If
                             End If
-
-                            WhaleyC = WhaleyC - 1
                         Next
 
                         If TodimL = 0 Then
@@ -870,26 +868,26 @@ Public Class AddinModule
                                 If TodimL2 = Jogadores - 2 Then
                                     xlPlanilha2.Cells(5 + Iter - 1, (Jogadores * 2) + 3).Value = "Equilíbrio " & Iter
                                     xlPlanilha2.Cells(5 + Iter - 1, (Jogadores * 3) + 5).Value = "Pagamentos"
-                                    For EO = 0 To Jogadores - 1
-                                        xlPlanilha2.Cells(4, ((Jogadores * 2) + 4) + EO).Value = VetorNomeJogs(EO)
-                                        xlPlanilha2.Cells(4, ((Jogadores * 3) + 6) + EO).Value = VetorNomeJogs(EO)
+                                    For ContJogador = 0 To Jogadores - 1
+                                        xlPlanilha2.Cells(4, ((Jogadores * 2) + 4) + ContJogador).Value = VetorNomeJogs(ContJogador)
+                                        xlPlanilha2.Cells(4, ((Jogadores * 3) + 6) + ContJogador).Value = VetorNomeJogs(ContJogador)
                                     Next
                                     xlPlanilha2.Cells(4, (Jogadores * 4) + 7).Value = "Média"
                                     xlPlanilha2.Cells(4, (Jogadores * 4) + 9).Value = "Norma"
                                     xlPlanilha2.Cells(4, (Jogadores * 4) + 10).Value = "Entropia"
                                     xlPlanilha2.Cells(4, (Jogadores * 4) + 12).Value = "Norma+Entropia"
-                                    For EO = 0 To Jogadores - 1
-                                        Media2 = Media2 + VetorV(EO)
-                                        Norma1 = Norma1 + (VetorV(EO) ^ 2)
-                                        Desvio = Desvio + VetorV(EO)
+                                    For ContJogador = 0 To Jogadores - 1
+                                        Media2 = Media2 + VetorV(ContJogador)
+                                        Norma1 = Norma1 + (VetorV(ContJogador) ^ 2)
+                                        Desvio = Desvio + VetorV(ContJogador)
                                     Next
-                                    For EO = 0 To Jogadores - 1
-                                        Norma2 = Norma2 + (((VetorV(EO) / Media2) * Math.Log(VetorV(EO) / Media2)))
+                                    For ContJogador = 0 To Jogadores - 1
+                                        Norma2 = Norma2 + (((VetorV(ContJogador) / Media2) * Math.Log(VetorV(ContJogador) / Media2)))
                                     Next
-                                    For EO = 0 To Jogadores - 1
-                                        VetorV1(EO) = EquilibriosJogo(EO)
-                                        xlPlanilha2.Cells(5 + EQCount, (Jogadores * 2) + 3 + EO + 1).Value = VetorV1(EO)
-                                        xlPlanilha2.Cells(5 + EQCount, (Jogadores * 3) + 5 + EO + 1).Value = VetorV(EO)
+                                    For ContJogador = 0 To Jogadores - 1
+                                        VetorV1(ContJogador) = EquilibriosJogo(ContJogador)
+                                        xlPlanilha2.Cells(5 + EQCount, (Jogadores * 2) + 3 + ContJogador + 1).Value = VetorV1(ContJogador)
+                                        xlPlanilha2.Cells(5 + EQCount, (Jogadores * 3) + 5 + ContJogador + 1).Value = VetorV(ContJogador)
                                     Next
                                     xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 7).Value = Desvio / Jogadores
                                     xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 9).Value = Norma1 ^ 0.5
@@ -911,9 +909,9 @@ Public Class AddinModule
                             ' Inicializa vetor de equilíbrios e índices para Phi-grau dos jogadores
                             Flag = True
                             Counter = 0
-                            For EO = 0 To Jogadores - 1
-                                PhiGrauJogadorJogo(EO) = ""
-                                PhiGrauJogador(EO) = ""
+                            For ContJogador = 0 To Jogadores - 1
+                                PhiGrauJogadorJogo(ContJogador) = ""
+                                PhiGrauJogador(ContJogador) = ""
                             Next
                             If 1 + ContPasso <> Alternativas + 1 Then
                                 EquilibrioReferendum(ContCriterios) = 1 + ContPasso
@@ -946,11 +944,9 @@ Public Class AddinModule
                                 ContCriterios = Jogadores
                             End If
                         End If
-                        ' Reinicia variáveis de controle
-                        WhaleyC = 0
                         ' Reinicia VetorV
-                        For WhaleyT = 0 To Jogadores - 1
-                            VetorV(WhaleyT) = 0
+                        For ContJogador2 = 0 To Jogadores - 1
+                            VetorV(ContJogador2) = 0
                         Next
 
                     Next
@@ -983,9 +979,9 @@ Public Class AddinModule
                     End If
                 Next
 
-                For EO = 0 To Jogadores - 1
-                    xlPlanilha2.Cells(4, (Jogadores * 2) + 4 + EO).Value = VetorNomeJogs(EO)
-                    xlPlanilha2.Cells(4, (Jogadores * 3) + 6 + EO).Value = VetorNomeJogs(EO)
+                For ContJogador = 0 To Jogadores - 1
+                    xlPlanilha2.Cells(4, (Jogadores * 2) + 4 + ContJogador).Value = VetorNomeJogs(ContJogador)
+                    xlPlanilha2.Cells(4, (Jogadores * 3) + 6 + ContJogador).Value = VetorNomeJogs(ContJogador)
                 Next
                 xlPlanilha2.Cells(4, (Jogadores * 4) + 7).Value = "Média"
                 xlPlanilha2.Cells(4, (Jogadores * 4) + 9).Value = "Norma"
@@ -1000,24 +996,24 @@ Public Class AddinModule
                         ' norm in Q, the entropy in R and norm plus entropy in T.
                         xlPlanilha2.Cells(5 + EQCount, (Jogadores * 2) + 3).Value = "Solução " & EQCount + 1
                         xlPlanilha2.Cells(5 + EQCount, (Jogadores * 3) + 5).Value = "Pagamentos"
-                        For EO = 0 To Jogadores - 1
-                            VetorLinha(EO) = MatrizGrau(TodimK, EO)
-                            Media2 = Media2 + VetorLinha(EO)
-                            Norma1 = Norma1 + (VetorLinha(EO) ^ 2)
-                            Desvio = Desvio + VetorLinha(EO)
+                        For ContJogador = 0 To Jogadores - 1
+                            VetorLinha(ContJogador) = MatrizGrau(TodimK, ContJogador)
+                            Media2 = Media2 + VetorLinha(ContJogador)
+                            Norma1 = Norma1 + (VetorLinha(ContJogador) ^ 2)
+                            Desvio = Desvio + VetorLinha(ContJogador)
                         Next
-                        For EO = 0 To Jogadores - 1
+                        For ContJogador = 0 To Jogadores - 1
                             ' Entropy uses the shares p = degree / sum of degrees and is written
                             ' as minus the sum of p ln p, divided by ln J. Degrees 0.8 and 0.2
                             ' give about 0.722, while equal degrees give 1. For the same pair,
                             ' Norma is the Euclidean length √0.68 ≈ 0.825 and Média is the plain
                             ' mean 0.5.
-                            Norma2 = Norma2 + (((VetorLinha(EO) / Media2) * Math.Log(VetorLinha(EO) / Media2)))
+                            Norma2 = Norma2 + (((VetorLinha(ContJogador) / Media2) * Math.Log(VetorLinha(ContJogador) / Media2)))
                         Next
-                        For EO = 0 To Jogadores - 1
-                            VetorV1(EO) = MatrizJogadas(TodimK, EO)
-                            xlPlanilha2.Cells(5 + EQCount, (Jogadores * 2) + 3 + EO + 1).Value = MatrizJogadas(TodimK, EO)
-                            xlPlanilha2.Cells(5 + EQCount, (Jogadores * 3) + 5 + EO + 1).Value = VetorLinha(EO)
+                        For ContJogador = 0 To Jogadores - 1
+                            VetorV1(ContJogador) = MatrizJogadas(TodimK, ContJogador)
+                            xlPlanilha2.Cells(5 + EQCount, (Jogadores * 2) + 3 + ContJogador + 1).Value = MatrizJogadas(TodimK, ContJogador)
+                            xlPlanilha2.Cells(5 + EQCount, (Jogadores * 3) + 5 + ContJogador + 1).Value = VetorLinha(ContJogador)
                         Next
                         xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 7).Value = Desvio / Jogadores
                         xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 9).Value = Norma1 ^ 0.5
