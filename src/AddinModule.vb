@@ -169,7 +169,7 @@ Public Class AddinModule
 
         ' Decidir método de resolução
         Dim PHINumero, PHITodim, VetX, VetY, VetT, Iter As Integer
-        Dim Media2, Desvio, Norma1, Norma2, centroR As Double
+        Dim Media2, Desvio, Norma1, Norma2, GrauMaximo As Double
         Dim UsarPesos As Boolean
 
         ' The combo text must match an item caption exactly; its designer default is Phi UTODIM.
@@ -359,7 +359,7 @@ Public Class AddinModule
                     Next
                 Next
 
-                Dim YYY As Object(,,,) = New Object(0 To Alternativas - 1, 0 To Criterios - 1, 0 To Jogadores - 1, 0 To Alternativas) {}
+                Dim ProdX As Object(,,,) = New Object(0 To Alternativas - 1, 0 To Criterios - 1, 0 To Jogadores - 1, 0 To Alternativas) {}
                 Dim Yi As Object(,,) = New Object(0 To Alternativas - 1, 0 To Jogadores - 1, 0 To Alternativas) {}
 
                 ' Iter runs to A so each alternative is also paired with the ideal row. Yi is the
@@ -368,8 +368,8 @@ Public Class AddinModule
                     For TodimL = 0 To Jogadores - 1
                         For TodimK = 0 To Alternativas - 1
                             For ContColuna = 0 To Criterios - 1
-                                YYY(TodimK, ContColuna, TodimL, Iter) = MatX(TodimK, ContColuna, TodimL) * MatX(Iter, ContColuna, TodimL)
-                                Yi(TodimK, TodimL, Iter) = Yi(TodimK, TodimL, Iter) + YYY(TodimK, ContColuna, TodimL, Iter)
+                                ProdX(TodimK, ContColuna, TodimL, Iter) = MatX(TodimK, ContColuna, TodimL) * MatX(Iter, ContColuna, TodimL)
+                                Yi(TodimK, TodimL, Iter) = Yi(TodimK, TodimL, Iter) + ProdX(TodimK, ContColuna, TodimL, Iter)
                             Next
                         Next
                     Next
@@ -436,24 +436,24 @@ Public Class AddinModule
                     Next
                 Next
 
-                ' Max(i)(j)|X(i)(j)| --> bort
-                Dim Bort As Object(,) = New Object(0 To Criterios - 1, 0 To Jogadores - 1) {}
+                ' Max(i)(j)|X(i)(j)| --> MaxX
+                Dim MaxX As Object(,) = New Object(0 To Criterios - 1, 0 To Jogadores - 1) {}
 
                 For TodimL = 0 To Jogadores - 1
                     For ContColuna = 0 To Criterios - 1
                         For TodimK = 0 To Alternativas - 1
-                            If MatX(TodimK, ContColuna, TodimL) >= Bort(ContColuna, TodimL) Then
-                                Bort(ContColuna, TodimL) = MatX(TodimK, ContColuna, TodimL)
+                            If MatX(TodimK, ContColuna, TodimL) >= MaxX(ContColuna, TodimL) Then
+                                MaxX(ContColuna, TodimL) = MatX(TodimK, ContColuna, TodimL)
                             End If
                         Next
                     Next
                 Next
 
-                ' Max(k){_bort_}
+                ' Max(k){MaxX}
                 For TodimL = 0 To Jogadores - 1
                     For ContColuna = 0 To Criterios - 1
                         For TodimK = 0 To Alternativas
-                            MatX(Alternativas, ContColuna, TodimL) = Bort(ContColuna, TodimL)
+                            MatX(Alternativas, ContColuna, TodimL) = MaxX(ContColuna, TodimL)
                         Next
                     Next
                 Next
@@ -957,7 +957,7 @@ Public Class AddinModule
                 Dim VetorLinha(0 To Jogadores - 1) As Object
                 Dim VetorV1(0 To Jogadores - 1) As Object
 
-                centroR = 0
+                GrauMaximo = 0
                 EQCount = 0
                 For TodimK = 0 To JogadasViaveis - 1
                     GrauJogada(TodimK) = 1
@@ -972,10 +972,10 @@ Public Class AddinModule
                             GrauJogada(TodimK) = GrauJogada(TodimK) * (MatrizGrau(TodimK, ContColuna) ^ (1 / Jogadores))
                         End If
                     Next
-                    ' centroR keeps the highest score seen so far; a tie leaves its value
+                    ' GrauMaximo keeps the highest score seen so far; a tie leaves its value
                     ' unchanged.
-                    If GrauJogada(TodimK) >= centroR Then
-                        centroR = GrauJogada(TodimK)
+                    If GrauJogada(TodimK) >= GrauMaximo Then
+                        GrauMaximo = GrauJogada(TodimK)
                     End If
                 Next
 
@@ -988,9 +988,9 @@ Public Class AddinModule
                 xlPlanilha2.Cells(4, (Jogadores * 4) + 10).Value = "Entropia"
                 xlPlanilha2.Cells(4, (Jogadores * 4) + 12).Value = "Norma+Entropia"
                 For TodimK = 0 To JogadasViaveis - 1
-                    ' centroR is copied from GrauJogada, so exact equality matches every
+                    ' GrauMaximo is copied from GrauJogada, so exact equality matches every
                     ' combination tied at the maximum, and each one gets its own solution row.
-                    If GrauJogada(TodimK) = centroR Then
+                    If GrauJogada(TodimK) = GrauMaximo Then
                         ' Output columns depend on J. With two players the label is in G, the
                         ' choices in H:I, Pagamentos in K, the degrees in L:M, the mean in O, the
                         ' norm in Q, the entropy in R and norm plus entropy in T.
