@@ -76,13 +76,13 @@ Public Class AddinModule
         ' Excluir a planilha "Matriz e vetores" se já existir
         Dim xlSheets As Excel.Sheets
         xlSheets = Me.ExcelApp.ActiveWorkbook.Worksheets
-        Dim ContViabilidade, ContCriterios, ContPasso As Integer
+        Dim ContPlanilha, ContCriterios, ContPasso As Integer
 
-        For ContViabilidade = 1 To xlSheets.Count
-            If xlSheets(ContViabilidade).Name = "Matriz e vetores" Then
+        For ContPlanilha = 1 To xlSheets.Count
+            If xlSheets(ContPlanilha).Name = "Matriz e vetores" Then
                 ' Alerts were turned off above, so the delete does not ask for confirmation. Exit
                 ' For is needed because the collection shifts once a sheet is gone.
-                xlSheets(ContViabilidade).Delete()
+                xlSheets(ContPlanilha).Delete()
                 Exit For
             End If
         Next
@@ -169,7 +169,7 @@ Public Class AddinModule
 
         ' Decidir método de resolução
         Dim PHINumero, PHITodim, VetX, VetY, VetT, Iter As Integer
-        Dim Media2, Desvio, Norma1, Norma2, GrauMaximo As Double
+        Dim TotalGraus, SomaGraus, Norma1, SomaEntropia, GrauMaximo As Double
         Dim UsarPesos As Boolean
 
         ' The combo text must match an item caption exactly; its designer default is Phi UTODIM.
@@ -506,13 +506,13 @@ Public Class AddinModule
         ' Excluir a planilha "Jogo" se já existir
         Dim xlSheets As Excel.Sheets
         xlSheets = Me.ExcelApp.ActiveWorkbook.Worksheets
-        Dim ContViabilidade As Integer
+        Dim ContPlanilha As Integer
 
         ' This follows the same pattern as the input sheet: alerts are already off, and the loop
         ' stops at the first match because the collection shifts.
-        For ContViabilidade = 1 To xlSheets.Count
-            If xlSheets(ContViabilidade).Name = "Jogo" Then
-                xlSheets(ContViabilidade).Delete()
+        For ContPlanilha = 1 To xlSheets.Count
+            If xlSheets(ContPlanilha).Name = "Jogo" Then
+                xlSheets(ContPlanilha).Delete()
                 Exit For
             End If
         Next
@@ -877,27 +877,27 @@ Public Class AddinModule
                                     xlPlanilha2.Cells(4, (Jogadores * 4) + 10).Value = "Entropia"
                                     xlPlanilha2.Cells(4, (Jogadores * 4) + 12).Value = "Norma+Entropia"
                                     For ContJogador = 0 To Jogadores - 1
-                                        Media2 = Media2 + VetorV(ContJogador)
+                                        TotalGraus = TotalGraus + VetorV(ContJogador)
                                         Norma1 = Norma1 + (VetorV(ContJogador) ^ 2)
-                                        Desvio = Desvio + VetorV(ContJogador)
+                                        SomaGraus = SomaGraus + VetorV(ContJogador)
                                     Next
                                     For ContJogador = 0 To Jogadores - 1
-                                        Norma2 = Norma2 + (((VetorV(ContJogador) / Media2) * Math.Log(VetorV(ContJogador) / Media2)))
+                                        SomaEntropia = SomaEntropia + (((VetorV(ContJogador) / TotalGraus) * Math.Log(VetorV(ContJogador) / TotalGraus)))
                                     Next
                                     For ContJogador = 0 To Jogadores - 1
                                         VetorV1(ContJogador) = EquilibriosJogo(ContJogador)
                                         xlPlanilha2.Cells(5 + EQCount, (Jogadores * 2) + 3 + ContJogador + 1).Value = VetorV1(ContJogador)
                                         xlPlanilha2.Cells(5 + EQCount, (Jogadores * 3) + 5 + ContJogador + 1).Value = VetorV(ContJogador)
                                     Next
-                                    xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 7).Value = Desvio / Jogadores
+                                    xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 7).Value = SomaGraus / Jogadores
                                     xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 9).Value = Norma1 ^ 0.5
                                     'ent
-                                    xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 10).Value = (-1 * Norma2) / Math.Log(Jogadores)
-                                    xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 12).Value = ((-1 * Norma2) / Math.Log(Jogadores)) + (Norma1 ^ 0.5)
-                                    Media2 = 0
-                                    Norma2 = 0
+                                    xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 10).Value = (-1 * SomaEntropia) / Math.Log(Jogadores)
+                                    xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 12).Value = ((-1 * SomaEntropia) / Math.Log(Jogadores)) + (Norma1 ^ 0.5)
+                                    TotalGraus = 0
+                                    SomaEntropia = 0
                                     Norma1 = 0
-                                    Desvio = 0
+                                    SomaGraus = 0
                                     EQCount = EQCount + 1
                                     Iter = Iter + 1
                                 End If
@@ -998,9 +998,9 @@ Public Class AddinModule
                         xlPlanilha2.Cells(5 + EQCount, (Jogadores * 3) + 5).Value = "Pagamentos"
                         For ContJogador = 0 To Jogadores - 1
                             VetorLinha(ContJogador) = MatrizGrau(TodimK, ContJogador)
-                            Media2 = Media2 + VetorLinha(ContJogador)
+                            TotalGraus = TotalGraus + VetorLinha(ContJogador)
                             Norma1 = Norma1 + (VetorLinha(ContJogador) ^ 2)
-                            Desvio = Desvio + VetorLinha(ContJogador)
+                            SomaGraus = SomaGraus + VetorLinha(ContJogador)
                         Next
                         For ContJogador = 0 To Jogadores - 1
                             ' Entropy uses the shares p = degree / sum of degrees and is written
@@ -1008,24 +1008,24 @@ Public Class AddinModule
                             ' give about 0.722, while equal degrees give 1. For the same pair,
                             ' Norma is the Euclidean length √0.68 ≈ 0.825 and Média is the plain
                             ' mean 0.5.
-                            Norma2 = Norma2 + (((VetorLinha(ContJogador) / Media2) * Math.Log(VetorLinha(ContJogador) / Media2)))
+                            SomaEntropia = SomaEntropia + (((VetorLinha(ContJogador) / TotalGraus) * Math.Log(VetorLinha(ContJogador) / TotalGraus)))
                         Next
                         For ContJogador = 0 To Jogadores - 1
                             VetorV1(ContJogador) = MatrizJogadas(TodimK, ContJogador)
                             xlPlanilha2.Cells(5 + EQCount, (Jogadores * 2) + 3 + ContJogador + 1).Value = MatrizJogadas(TodimK, ContJogador)
                             xlPlanilha2.Cells(5 + EQCount, (Jogadores * 3) + 5 + ContJogador + 1).Value = VetorLinha(ContJogador)
                         Next
-                        xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 7).Value = Desvio / Jogadores
+                        xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 7).Value = SomaGraus / Jogadores
                         xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 9).Value = Norma1 ^ 0.5
                         'ent
-                        xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 10).Value = (-1 * Norma2) / Math.Log(Jogadores)
-                        xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 12).Value = ((-1 * Norma2) / Math.Log(Jogadores)) + (Norma1 ^ 0.5)
+                        xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 10).Value = (-1 * SomaEntropia) / Math.Log(Jogadores)
+                        xlPlanilha2.Cells(5 + EQCount, (Jogadores * 4) + 12).Value = ((-1 * SomaEntropia) / Math.Log(Jogadores)) + (Norma1 ^ 0.5)
                         ' The accumulators carry across solution rows, so they must be cleared
                         ' before the next tied combination.
-                        Media2 = 0
-                        Norma2 = 0
+                        TotalGraus = 0
+                        SomaEntropia = 0
                         Norma1 = 0
-                        Desvio = 0
+                        SomaGraus = 0
                         EQCount = EQCount + 1
                     End If
                 Next
