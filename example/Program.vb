@@ -44,7 +44,7 @@ Module Program
         Click(Controls, "Criar e solucionar jogo")
         Print(App.ActiveSheet)
 
-        Controls.OfType(Of ADXRibbonGroup)().First(Function(Group) Group.Caption = "Sobre").Controls.OfType(Of ADXRibbonButton)().First().Click()
+        Click(Controls, "Sobre o UFManager versão acadêmica")
         Return 0
     End Function
 

@@ -184,7 +184,7 @@ Public Class AddinModuleTests
         Dim Output As New StringWriter, Before As TextWriter = Console.Out
         Console.SetOut(Output)
         Try
-            Controls.OfType(Of ADXRibbonGroup)().First(Function(Group) Group.Caption = "Sobre").Controls.OfType(Of ADXRibbonButton)().First().Click()
+            Click("Sobre o UFManager versão acadêmica")
         Finally
             Console.SetOut(Before)
         End Try
